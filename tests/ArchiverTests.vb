@@ -24,17 +24,18 @@ Public Class ArchiverTests
     Public Sub OpenListsEntriesAndExtractAllWritesTheLiveOnes()
         Dim archive As String = IO.Path.Combine(NewTempFolder(), "UODEMO.DAT")
         Using stream As New IO.FileStream(archive, IO.FileMode.Create)
-            AddEntry(stream, 0, "./data/x.txt", 1000, Text.Encoding.ASCII.GetBytes("hello"))
-            AddEntry(stream, 276, "|/gone.txt", 1005, Text.Encoding.ASCII.GetBytes("gone"))
-            AddEntry(stream, 552, "@@@.@@@", 0, New Byte() {})
+            AddEntry(stream, 0, "./data/x.txt", 1200, Text.Encoding.ASCII.GetBytes("hello"))
+            AddEntry(stream, 276, "|/gone.txt", 1205, Text.Encoding.ASCII.GetBytes("gone"))
+            AddEntry(stream, 552, "", 0, New Byte() {})
+            AddEntry(stream, 828, "@@@.@@@", 0, New Byte() {})
         End Using
 
         Using form As New FormMain()
             form.Controls("TextBox2").Text = archive
             form.OpenFiles()
             Dim items = CType(form.Controls("ListView1"), ListView).Items
-            Assert.Equal({"./data/x.txt", "|/gone.txt"}, items.Cast(Of ListViewItem).Select(Function(item) item.Text))
-            Assert.Equal({"|/gone.txt", "0x3ED", "0x4", "0", "0x4", "0x114"}, items(1).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(subItem) subItem.Text))
+            Assert.Equal({"./data/x.txt", "|/gone.txt", ""}, items.Cast(Of ListViewItem).Select(Function(item) item.Text))
+            Assert.Equal({"|/gone.txt", "0x4B5", "0x4", "0", "0x4", "0x114"}, items(1).SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(subItem) subItem.Text))
 
             Dim target As String = NewTempFolder()
             Dim ok As Boolean = True

@@ -75,13 +75,16 @@ Module Main
                 Threading.Thread.Sleep(1)
             End While
 
-            ' A hidden form means the user closed it during the scan, so nothing is dumped.
+            ' A hidden form means the user closed it during the scan, so nothing is dumped and the
+            ' exit code reports the failure.
             If frmMain.Visible Then
                 frmMain.DoDump(dstPath, frmMain.GetExtensionForLanguage(scriptSpec), False)
 
 
                 frmMain.Enabled = True
                 frmMain.Close()
+            Else
+                errorCode = 1
             End If
         Else
             frmMain = New FormMain

@@ -186,7 +186,7 @@ Public Class FormMain
         End Try
 
         Dim filedata As Byte()
-        Dim fs As IO.FileStream
+        Dim fs As IO.FileStream = Nothing
         Dim bw As IO.BinaryWriter
         Try
             filedata = UODAT.ReadFile(Stream, header)
@@ -198,6 +198,7 @@ Public Class FormMain
             fs.Close()
             Shell("notepad.exe """ & path & """", AppWinStyle.NormalFocus)
         Catch ex As Exception
+            If Not fs Is Nothing Then fs.Close()
             MsgBox(ex.Message)
         End Try
     End Sub
@@ -231,10 +232,10 @@ Public Class FormMain
             path = dialog.FileName
 
             Dim filedata As Byte() = UODAT.ReadFile(Stream, header)
-            Dim fs As New IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
-            Dim bw As New IO.BinaryWriter(fs)
-            If Not filedata Is Nothing Then bw.Write(filedata, 0, filedata.Length)
-            fs.Close()
+            Using fs As New IO.FileStream(path, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
+                Dim bw As New IO.BinaryWriter(fs)
+                If Not filedata Is Nothing Then bw.Write(filedata, 0, filedata.Length)
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -358,6 +359,10 @@ Public Class FormMain
             UODAT.WriteHeader(Stream, header)
         Catch ex As Exception
             MsgBox("Error!" & ControlChars.NewLine & ControlChars.NewLine & ex.Message)
+            ' The list item still shows the stored path: take it back and reset the button.
+            header.FilePath = item.Text
+            ListView1_SelectedIndexChanged(sender, e)
+            Exit Sub
         End Try
 
         'Display updated info
@@ -410,7 +415,7 @@ Public Class FormMain
 
     ''' <summary>
     ''' This only sets allok to False, never to True, so the caller must start it at True. Deleted
-    ''' entries, whose path starts with "|", are skipped.
+    ''' entries, whose path starts with "|", and entries with an empty path are skipped.
     ''' </summary>
     Public Sub DoExtract(path As String, ByRef allok As Boolean)
         For Each item As ListViewItem In ListView1.Items
@@ -426,7 +431,7 @@ Public Class FormMain
             Dim filesystempath = path
             Dim inside As Boolean = True
 
-            If Not header.FilePath.Chars(0) = "|" Then
+            If header.FilePath.Length > 0 AndAlso Not header.FilePath.Chars(0) = "|" Then
                 Dim nodes As String() = header.FilePath.Split("/"c)
                 For i As Integer = nodes.GetLowerBound(0) To nodes.GetUpperBound(0)
                     Dim node As String = nodes(i)
@@ -474,10 +479,10 @@ Public Class FormMain
 
                 Dim filedata As Byte() = UODAT.ReadFile(Stream, header)
                 Try
-                    Dim fs As New IO.FileStream(filesystempath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
-                    Dim bw As New IO.BinaryWriter(fs)
-                    If Not filedata Is Nothing Then bw.Write(filedata, 0, filedata.Length)
-                    fs.Close()
+                    Using fs As New IO.FileStream(filesystempath, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.Read)
+                        Dim bw As New IO.BinaryWriter(fs)
+                        If Not filedata Is Nothing Then bw.Write(filedata, 0, filedata.Length)
+                    End Using
                 Catch ex As Exception
                     MsgBox("Unable to create file: " & filesystempath & ControlChars.NewLine & "Reason:" & ex.Message, MsgBoxStyle.Critical)
                     allok = False
