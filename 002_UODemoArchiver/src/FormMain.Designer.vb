@@ -33,7 +33,7 @@ Partial Class FormMain
         Me.ColumnHeader_ReservedSize = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader_IsUnknown2 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.ColumnHeader_FileSize = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
-        Me.ColumnHeader_Unknown3 = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
+        Me.ColumnHeader_FilePosition = CType(New System.Windows.Forms.ColumnHeader(), System.Windows.Forms.ColumnHeader)
         Me.Button_Extract = New System.Windows.Forms.Button()
         Me.Button_ExtractAll = New System.Windows.Forms.Button()
         Me.Button_QuickView = New System.Windows.Forms.Button()
@@ -97,7 +97,7 @@ Partial Class FormMain
         Me.ListView1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader_Path, Me.ColumnHeader_FilePointer, Me.ColumnHeader_ReservedSize, Me.ColumnHeader_IsUnknown2, Me.ColumnHeader_FileSize, Me.ColumnHeader_Unknown3})
+        Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader_Path, Me.ColumnHeader_FilePointer, Me.ColumnHeader_ReservedSize, Me.ColumnHeader_IsUnknown2, Me.ColumnHeader_FileSize, Me.ColumnHeader_FilePosition})
         Me.ListView1.FullRowSelect = True
         Me.ListView1.HideSelection = False
         Me.ListView1.Location = New System.Drawing.Point(12, 79)
@@ -132,10 +132,10 @@ Partial Class FormMain
         Me.ColumnHeader_FileSize.Text = "Size"
         Me.ColumnHeader_FileSize.Width = 66
         '
-        'ColumnHeader_Unknown3
+        'ColumnHeader_FilePosition
         '
-        Me.ColumnHeader_Unknown3.Text = "Last Position"
-        Me.ColumnHeader_Unknown3.Width = 85
+        Me.ColumnHeader_FilePosition.Text = "Last Position"
+        Me.ColumnHeader_FilePosition.Width = 85
         '
         'Button_Extract
         '
@@ -237,7 +237,7 @@ Partial Class FormMain
     Friend WithEvents ColumnHeader_IsUnknown1 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_Unknown2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_FileSize As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ColumnHeader_Unknown3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader_FilePosition As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_ReservedSize As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_IsUnknown2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents Button_Extract As System.Windows.Forms.Button
