@@ -234,8 +234,6 @@ Partial Class FormMain
     Friend WithEvents ListView1 As System.Windows.Forms.ListView
     Friend WithEvents ColumnHeader_Path As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_FilePointer As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ColumnHeader_IsUnknown1 As System.Windows.Forms.ColumnHeader
-    Friend WithEvents ColumnHeader_Unknown2 As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_FileSize As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_FilePosition As System.Windows.Forms.ColumnHeader
     Friend WithEvents ColumnHeader_ReservedSize As System.Windows.Forms.ColumnHeader
